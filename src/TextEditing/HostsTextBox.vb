@@ -1,0 +1,122 @@
+Imports System.Drawing.Point
+Imports System.Runtime.InteropServices
+Imports System.Drawing
+Imports System.Drawing.Drawing2D
+Namespace TextEditing
+Friend Class HostsTextBox
+    Inherits RichTextBox
+    Private _undoList As List(Of UndoEntry)
+    Private _redoStack As Stack(Of UndoEntry)
+    Friend _isHighlighting As Boolean
+    Private _currentEntry As UndoEntry
+    Private _lastPosition As Integer
+    Friend _lastText As String
+    Friend _loadProgressBar As ProgressBar
+
+    Private _isBusy As Boolean
+
+
+    ''' <summary>
+    ''' Shared: one value for every HostsTextBox instance.
+    ''' </summary>
+    Friend Shared _suppressEvents As Boolean
+    Friend Shared LineTotal As Integer
+    Friend Shared CharTotal As Integer
+    Private _progressForm As hostsED.Form3
+    Private Const ScrollStep As Integer = 15
+    Private _scrollPosition As Integer
+    Private _isUpdating As Boolean
+    Friend Declare Function LockWindowUpdate Lib "user32.dll" (ByVal hWnd As IntPtr) As Integer
+    Private Declare Function GetScrollPos Lib "user32" (ByVal hWnd As IntPtr, ByVal nBar As Integer) As Integer
+    ''' <summary>
+    ''' lp goes by reference, so the window gets a pointer to a two-integer POINT and can write
+    ''' results back.
+    ''' </summary>
+    Public Declare Function SendMessageW Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wp As Integer, ByRef lp As Point) As Integer
+
+    Public Sub New()
+
+
+    End Sub
+
+    Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+        MyBase.OnTextChanged(e)
+    End Sub
+    Friend Sub SetScrollPos(ByVal e As Integer)
+
+    End Sub
+    ''' <summary>
+    ''' Returns the character offset of the selection start, not a line index.
+    ''' </summary>
+    Friend Function GetCaretLine() As Integer
+        Return Me.SelectionStart
+    End Function
+    Friend Sub ApplyHighlighting()
+    End Sub
+    Friend Function IsUndoEnabled() As Boolean
+    End Function
+    Friend Function IsRedoEnabled() As Boolean
+    End Function
+    Friend Sub Undo()
+
+
+    End Sub
+    Friend Sub Redo()
+    End Sub
+    Private Sub UpdateUndoHistory()
+
+    End Sub
+    Friend Sub SelectRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
+
+
+    End Sub
+    Friend Sub ScrollToLine(ByVal e As Integer, ByVal r As Integer)
+    End Sub
+    Friend Sub RefreshDisplay(Optional ByVal e As Boolean = True)
+
+
+    End Sub
+
+    Private Sub ClearHighlighting()
+
+    End Sub
+    Friend Sub HighlightRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
+
+    End Sub
+    Friend Sub BeginUpdate()
+    End Sub
+
+    Friend Sub EndUpdate()
+    End Sub
+
+
+    Protected Overrides Sub WndProc(ByRef e As Message)
+        MyBase.WndProc(e)
+    End Sub
+    ''' <summary>
+    ''' X carries SelectionStart and Y SelectionLength; nothing here reads the mouse.
+    ''' </summary>
+    Public Function GetMouseLocation() As Point
+        Return New Point(Me.SelectionStart, Me.SelectionLength)
+    End Function
+    ''' <summary>
+    ''' Start is set before length, so the length counts from the new start; Point(10, 4) selects
+    ''' characters 10 to 13.
+    ''' </summary>
+    Public Sub SetMouseLocation(ByVal value As Point)
+        Me.SelectionStart = value.X
+        Me.SelectionLength = value.Y
+    End Sub
+
+    Private Class UndoEntry
+        ''' <summary>
+        ''' ReadOnly, so these can only be set in the constructor.
+        ''' </summary>
+        Friend ReadOnly LineNumber As Integer
+        Friend ReadOnly OldText As String
+        Friend Sub New(ByVal value As String, ByVal row As Integer)
+
+        End Sub
+    End Class
+End Class
+End Namespace
