@@ -26,6 +26,7 @@ Friend Class HostsTextBox
     Private Const ScrollStep As Integer = 15
     Private _scrollPosition As Integer
     Private _isUpdating As Boolean
+    Private _selection As Point
     Friend Declare Function LockWindowUpdate Lib "user32.dll" (ByVal hWnd As IntPtr) As Integer
     Private Declare Function GetScrollPos Lib "user32" (ByVal hWnd As IntPtr, ByVal nBar As Integer) As Integer
     ''' <summary>
@@ -36,7 +37,8 @@ Friend Class HostsTextBox
 
     Public Sub New()
 
-
+        _undoList = New List(Of UndoEntry)
+        _redoStack = New Stack(Of UndoEntry)
     End Sub
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
@@ -44,6 +46,10 @@ Friend Class HostsTextBox
     End Sub
     Friend Sub SetScrollPos(ByVal e As Integer)
 
+        Dim p As Point = GetMouseLocation()
+        Me.Select(e, 0)
+        Me.ScrollToCaret()
+        SetMouseLocation(p)
     End Sub
     ''' <summary>
     ''' Returns the character offset of the selection start, not a line index.
@@ -52,6 +58,27 @@ Friend Class HostsTextBox
         Return Me.SelectionStart
     End Function
     Friend Sub ApplyHighlighting()
+        _isHighlighting = True
+        Dim lines() As String = Me.Lines
+        LineTotal = lines.Length
+        CharTotal = Me.TextLength
+        _loadProgressBar.Maximum = LineTotal
+        Me.SelectAll()
+        Me.SelectionColor = Me.ForeColor
+        Dim start As Integer = 0
+        For i As Integer = 0 To lines.Length - 1
+            Dim entry As String = lines(i).TrimStart()
+            If entry.StartsWith("#") Then
+                Me.Select(start, lines(i).Length)
+                Me.SelectionColor = Color.Green
+            ElseIf entry <> "" Then
+                Me.Select(start + lines(i).Length - entry.Length, entry.Split(" "c, vbTab(0))(0).Length)
+                Me.SelectionColor = Color.Blue
+            End If
+            start += lines(i).Length + 1
+            _loadProgressBar.Value = i + 1
+        Next
+        _isHighlighting = False
     End Sub
     Friend Function IsUndoEnabled() As Boolean
     End Function
@@ -68,25 +95,37 @@ Friend Class HostsTextBox
     End Sub
     Friend Sub SelectRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
 
-
+        Me.Select(e, r)
+        If s Then Me.ScrollToCaret()
     End Sub
     Friend Sub ScrollToLine(ByVal e As Integer, ByVal r As Integer)
+        SetScrollPos(Me.GetFirstCharIndexFromLine(e) + r)
     End Sub
     Friend Sub RefreshDisplay(Optional ByVal e As Boolean = True)
 
-
+        BeginUpdate()
+        If e Then ClearHighlighting()
+        ApplyHighlighting()
+        EndUpdate()
     End Sub
 
     Private Sub ClearHighlighting()
 
+        HighlightRange(0, Me.TextLength, False)
     End Sub
     Friend Sub HighlightRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
 
+        Me.Select(e, r)
+        Me.SelectionFont = New Font(Me.Font, If(s, FontStyle.Bold, FontStyle.Regular))
     End Sub
     Friend Sub BeginUpdate()
+        _selection = GetMouseLocation()
+        _scrollPosition = Me.GetCharIndexFromPosition(New Point(0, 0))
     End Sub
 
     Friend Sub EndUpdate()
+        SetMouseLocation(_selection)
+        SetScrollPos(_scrollPosition)
     End Sub
 
 

@@ -1,0 +1,68 @@
+Imports System.IO
+Imports TextEditing
+
+Namespace hostsED
+Public Class Form1
+    Friend Shared 运行中 As Boolean
+    Friend 文件 As String = If(My.Application.CommandLineArgs.Count > 0, My.Application.CommandLineArgs(0), Path.Combine(Environment.SystemDirectory, "drivers\etc\hosts"))
+    Private 原文 As String
+
+    Private Sub Form1_Load(ByVal e As Object, ByVal r As EventArgs) Handles MyBase.Load
+
+        HostsTextBox1._loadProgressBar = ProgressBar1
+        载入()
+    End Sub
+
+    Private Sub 载入()
+
+        原文 = File.ReadAllText(文件)
+        HostsTextBox._suppressEvents = True
+        HostsTextBox1.Text = 原文.Replace(vbCrLf, vbLf)
+        HostsTextBox._suppressEvents = False
+        HostsTextBox1._lastText = HostsTextBox1.Text
+        HostsTextBox1.RefreshDisplay()
+    End Sub
+
+    Private Sub 相关域名ToolStripMenuItem_Click(ByVal e As Object, ByVal r As EventArgs) Handles 相关域名ToolStripMenuItem.Click
+
+        Form2.Show()
+    End Sub
+
+    ' Shared, so that both of Form2's branches reach the same state from any thread.
+    Friend Shared Sub Rc()
+
+        运行中 = True
+        Dim f As Form1 = Application.OpenForms("Form1")
+        Dim t As HostsTextBox = f.HostsTextBox1
+        Dim 域名() As String = Nothing, 行() As String = Nothing
+        f.Invoke(New MethodInvoker(Sub()
+                                       域名 = Form2.RichTextBox1.Lines.Select(Function(d) d.Trim().ToLower()).Where(Function(d) d <> "").ToArray()
+                                       行 = t.Lines
+                                       Form3.ProgressBar1.Maximum = 行.Length
+                                       Form3.Show()
+                                       t.RefreshDisplay()
+                                   End Sub))
+        Dim 起点 As Integer = 0, 首行 As Integer = -1
+        For i As Integer = 0 To 行.Length - 1
+            Dim s As Integer = 起点, n As Integer = i
+            起点 += 行(i).Length + 1
+            If 行(i).Trim() = "" Then Continue For
+            Dim 相关 As Boolean = 行(i).Split("#"c)(0).Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Any(Function(h) 域名.Any(Function(d) h.ToLower() = d OrElse h.ToLower().EndsWith("." & d)))
+            If 相关 AndAlso 首行 < 0 Then 首行 = i
+            If Not f.Invoke(New Func(Of Boolean)(Function()
+                                                     Form3.ProgressBar1.Value = n + 1
+                                                     If 相关 Then t.HighlightRange(s, 行(n).Length)
+                                                     Return Form3.Visible
+                                                 End Function)) Then Exit For
+        Next
+        f.Invoke(New MethodInvoker(Sub()
+                                       Form3.Hide()
+                                       If 首行 >= 0 Then
+                                           t.SelectRange(t.GetFirstCharIndexFromLine(首行), 行(首行).Length)
+                                           t.ScrollToLine(首行, 0)
+                                       End If
+                                   End Sub))
+        运行中 = False
+    End Sub
+End Class
+End Namespace
