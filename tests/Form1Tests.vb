@@ -32,6 +32,38 @@ Public Class Form1Tests
         Assert.AreEqual(t.ForeColor, t.SelectionColor)
     End Sub
 
+    <Test> Public Sub SavesTheText()
+        Dim t As HostsTextBox = Open("127.0.0.1 localhost")
+        t.AppendText(vbLf & "# new")
+        f.保存ToolStripMenuItem.PerformClick()
+        Assert.AreEqual("127.0.0.1 localhost" & vbLf & "# new", File.ReadAllText(f.文件))
+    End Sub
+
+    Private Sub Type(ByVal t As HostsTextBox, ByVal at As Integer, ByVal text As String)
+        t.Select(at, 0)
+        t.SelectedText = text
+    End Sub
+
+    <Test> Public Sub UndoesAndRedoesLineWise()
+        Dim t As HostsTextBox = Open("a" & vbLf & "b" & vbLf & "c")
+        Type(t, 2, "1")
+        Type(t, 3, "2")
+        Type(t, 6, "3")
+        Assert.AreEqual({True, False}, {f.撤销ToolStripMenuItem.Enabled, f.重做ToolStripMenuItem.Enabled})
+        f.撤销ToolStripMenuItem.PerformClick()
+        Assert.AreEqual("a" & vbLf & "12b" & vbLf & "c", t.Text)
+        Assert.AreEqual(2, t.GetCaretLine())
+        f.撤销ToolStripMenuItem.PerformClick()
+        Assert.AreEqual("a" & vbLf & "b" & vbLf & "c", t.Text)
+        Assert.AreEqual({False, True}, {f.撤销ToolStripMenuItem.Enabled, f.重做ToolStripMenuItem.Enabled})
+        f.重做ToolStripMenuItem.PerformClick()
+        Assert.AreEqual("a" & vbLf & "12b" & vbLf & "c", t.Text)
+        Type(t, 0, "x")
+        Assert.IsFalse(f.重做ToolStripMenuItem.Enabled)
+        f.撤销ToolStripMenuItem.PerformClick()
+        Assert.AreEqual("a" & vbLf & "12b" & vbLf & "c", t.Text)
+    End Sub
+
     Private Function Marked(ByVal t As HostsTextBox, ByVal domains As String) As Integer()
         f.相关域名ToolStripMenuItem.PerformClick()
         My.MyProject.Forms.Form2.RichTextBox1.Text = domains

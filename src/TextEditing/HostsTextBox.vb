@@ -42,6 +42,7 @@ Friend Class HostsTextBox
     End Sub
 
     Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+        If Not _suppressEvents AndAlso Not _isHighlighting Then UpdateUndoHistory()
         MyBase.OnTextChanged(e)
     End Sub
     Friend Sub SetScrollPos(ByVal e As Integer)
@@ -51,11 +52,8 @@ Friend Class HostsTextBox
         Me.ScrollToCaret()
         SetMouseLocation(p)
     End Sub
-    ''' <summary>
-    ''' Returns the character offset of the selection start, not a line index.
-    ''' </summary>
     Friend Function GetCaretLine() As Integer
-        Return Me.SelectionStart
+        Return Me.GetLineFromCharIndex(Me.SelectionStart)
     End Function
     Friend Sub ApplyHighlighting()
         _isHighlighting = True
@@ -81,17 +79,41 @@ Friend Class HostsTextBox
         _isHighlighting = False
     End Sub
     Friend Function IsUndoEnabled() As Boolean
+        Return _undoList.Count > 0
     End Function
     Friend Function IsRedoEnabled() As Boolean
+        Return _redoStack.Count > 0
     End Function
     Friend Sub Undo()
 
-
+        Dim entry As UndoEntry = _undoList(_undoList.Count - 1)
+        _undoList.RemoveAt(_undoList.Count - 1)
+        _redoStack.Push(New UndoEntry(Me.Text, entry.LineNumber))
+        Restore(entry)
     End Sub
     Friend Sub Redo()
+        Dim entry As UndoEntry = _redoStack.Pop()
+        _undoList.Add(New UndoEntry(Me.Text, entry.LineNumber))
+        Restore(entry)
+    End Sub
+    Private Sub Restore(ByVal entry As UndoEntry)
+        _suppressEvents = True
+        Me.Text = entry.OldText
+        _suppressEvents = False
+        _lastText = Me.Text
+        _currentEntry = Nothing
+        RefreshDisplay()
+        Me.SelectionStart = Me.GetFirstCharIndexFromLine(Math.Min(entry.LineNumber, Me.GetLineFromCharIndex(Me.TextLength)))
     End Sub
     Private Sub UpdateUndoHistory()
 
+        If _currentEntry Is Nothing OrElse GetCaretLine() <> _lastPosition Then
+            _lastPosition = GetCaretLine()
+            _currentEntry = New UndoEntry(_lastText, _lastPosition)
+            _undoList.Add(_currentEntry)
+        End If
+        _lastText = Me.Text
+        _redoStack.Clear()
     End Sub
     Friend Sub SelectRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
 
@@ -154,7 +176,8 @@ Friend Class HostsTextBox
         Friend ReadOnly LineNumber As Integer
         Friend ReadOnly OldText As String
         Friend Sub New(ByVal value As String, ByVal row As Integer)
-
+            OldText = value
+            LineNumber = row
         End Sub
     End Class
 End Class

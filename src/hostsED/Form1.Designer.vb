@@ -15,6 +15,11 @@ Partial Class Form1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.文件ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.编辑ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.保存ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.撤销ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.重做ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.相关域名ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HostsTextBox1 = New TextEditing.HostsTextBox()
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
@@ -23,8 +28,38 @@ Partial Class Form1
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.相关域名ToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.文件ToolStripMenuItem, Me.编辑ToolStripMenuItem, Me.相关域名ToolStripMenuItem})
         Me.MenuStrip1.Name = "MenuStrip1"
+        '
+        '文件ToolStripMenuItem
+        '
+        Me.文件ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.保存ToolStripMenuItem})
+        Me.文件ToolStripMenuItem.Name = "文件ToolStripMenuItem"
+        Me.文件ToolStripMenuItem.Text = "文件"
+        '
+        '编辑ToolStripMenuItem
+        '
+        Me.编辑ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.撤销ToolStripMenuItem, Me.重做ToolStripMenuItem})
+        Me.编辑ToolStripMenuItem.Name = "编辑ToolStripMenuItem"
+        Me.编辑ToolStripMenuItem.Text = "编辑"
+        '
+        '保存ToolStripMenuItem
+        '
+        Me.保存ToolStripMenuItem.Name = "保存ToolStripMenuItem"
+        Me.保存ToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.保存ToolStripMenuItem.Text = "保存"
+        '
+        '撤销ToolStripMenuItem
+        '
+        Me.撤销ToolStripMenuItem.Name = "撤销ToolStripMenuItem"
+        Me.撤销ToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z), System.Windows.Forms.Keys)
+        Me.撤销ToolStripMenuItem.Text = "撤销"
+        '
+        '重做ToolStripMenuItem
+        '
+        Me.重做ToolStripMenuItem.Name = "重做ToolStripMenuItem"
+        Me.重做ToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
+        Me.重做ToolStripMenuItem.Text = "重做"
         '
         '相关域名ToolStripMenuItem
         '
@@ -62,6 +97,11 @@ Partial Class Form1
     End Sub
 
     Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents 文件ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 编辑ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 保存ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 撤销ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 重做ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents 相关域名ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents HostsTextBox1 As TextEditing.HostsTextBox
     Friend WithEvents ProgressBar1 As ProgressBar

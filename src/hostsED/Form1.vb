@@ -23,6 +23,28 @@ Public Class Form1
         HostsTextBox1.RefreshDisplay()
     End Sub
 
+    Private Sub 保存ToolStripMenuItem_Click(ByVal e As Object, ByVal r As EventArgs) Handles 保存ToolStripMenuItem.Click
+
+        原文 = HostsTextBox1.Text
+        File.WriteAllText(文件, 原文)
+    End Sub
+
+    Private Sub 撤销ToolStripMenuItem_Click(ByVal e As Object, ByVal r As EventArgs) Handles 撤销ToolStripMenuItem.Click
+
+        HostsTextBox1.Undo()
+    End Sub
+
+    Private Sub 重做ToolStripMenuItem_Click(ByVal e As Object, ByVal r As EventArgs) Handles 重做ToolStripMenuItem.Click
+
+        HostsTextBox1.Redo()
+    End Sub
+
+    Private Sub HostsTextBox1_TextChanged(ByVal e As Object, ByVal r As EventArgs) Handles HostsTextBox1.TextChanged
+
+        撤销ToolStripMenuItem.Enabled = HostsTextBox1.IsUndoEnabled()
+        重做ToolStripMenuItem.Enabled = HostsTextBox1.IsRedoEnabled()
+    End Sub
+
     Private Sub 相关域名ToolStripMenuItem_Click(ByVal e As Object, ByVal r As EventArgs) Handles 相关域名ToolStripMenuItem.Click
 
         Form2.Show()
