@@ -37,6 +37,24 @@ Public Class Form1Tests
         t.AppendText(vbLf & "# new")
         f.保存ToolStripMenuItem.PerformClick()
         Assert.AreEqual("127.0.0.1 localhost" & vbLf & "# new", File.ReadAllText(f.文件))
+        Dim asked As Boolean
+        Using Answer(Sub(box)
+                         asked = True
+                         box.Controls.OfType(Of Button)().Last().PerformClick()
+                     End Sub)
+            Pump(1.5, Function() asked)
+        End Using
+        Assert.IsFalse(asked)
+    End Sub
+
+    <Test> Public Sub ReloadsAfterAnOutsideWrite()
+        Dim t As HostsTextBox = Open("# old")
+        Using Answer(Sub(box) box.Controls.OfType(Of Button)().First().PerformClick())
+            File.WriteAllText(f.文件, "# new")
+            Pump(5, Function() t.Text = "# new")
+        End Using
+        Assert.AreEqual("# new", t.Text)
+        Assert.IsFalse(f.撤销ToolStripMenuItem.Enabled)
     End Sub
 
     Private Sub Type(ByVal t As HostsTextBox, ByVal at As Integer, ByVal text As String)
@@ -72,9 +90,7 @@ Public Class Form1Tests
         Do Until Form1.运行中
             Threading.Thread.Sleep(1)
         Loop
-        Do While Form1.运行中
-            Application.DoEvents()
-        Loop
+        Pump(5, Function() Not Form1.运行中)
         Dim p As Point = t.GetMouseLocation(), lines As New List(Of Integer)
         For i As Integer = 0 To t.Lines.Length - 1
             t.Select(t.GetFirstCharIndexFromLine(i), 1)

@@ -13,8 +13,18 @@ Class NativeDialogHelper
 
 
     Public Shared Function ShowMessage(ByVal owner As Form, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, ByVal defaultButton As MessageBoxDefaultButton, ByVal Str() As String) As DialogResult
-        ' Callers always get DialogResult.None, since Nothing becomes the enum's zero value.
-        Return Nothing
+        Dim form As New MessageBoxForm(buttons, Str)
+        Dim label As New Label With {.Text = message, .AutoSize = True, .Location = New Point(60, 20)}
+        form.Controls.Add(label)
+        If icon <> MessageBoxIcon.None Then form.Controls.Add(New PictureBox With {.Image = {SystemIcons.Hand, SystemIcons.Question, SystemIcons.Exclamation, SystemIcons.Asterisk}(icon \ 16 - 1).ToBitmap(), .Bounds = New Rectangle(15, 15, 32, 32)})
+        form.Text = caption
+        form.FormBorderStyle = FormBorderStyle.FixedDialog
+        form.StartPosition = FormStartPosition.CenterParent
+        form.ClientSize = New Size(Math.Max(label.PreferredWidth + 80, 260), label.PreferredHeight + 80)
+        form.ActiveControl = form.Controls(defaultButton \ 256)
+        Using form
+            Return form.ShowDialog(owner)
+        End Using
     End Function
 
 #End Region
@@ -37,16 +47,29 @@ Class NativeDialogHelper
             ' The caller's array is stored, not copied, so later changes to it show through.
             _buttonTexts = Str
             _buttons = buttons
+            LayoutButtons()
         End Sub
 
         Protected Overrides Sub OnShown(ByVal e As EventArgs)
             MyBase.OnShown((e))
         End Sub
         Protected Overrides Sub WndProc(ByRef e As Message)
+            ' WM_CLOSE
+            If e.Msg = &H10 Then
+                If _allowClose Then DialogResult = If(_buttons = MessageBoxButtons.OK, DialogResult.OK, DialogResult.Cancel)
+                Return
+            End If
             MyBase.WndProc((e))
         End Sub
         Private Sub LayoutButtons()
 
+            Dim results As String = {"1", "12", "345", "672", "67", "42"}(_buttons)
+            For i As Integer = 0 To results.Length - 1
+                Dim result As DialogResult = Val(results(i))
+                Controls.Add(New Button With {.Text = If(If(_buttonTexts, New String() {}).ElementAtOrDefault(i), {"", "确定", "取消", "中止", "重试", "忽略", "是", "否"}(result)), .DialogResult = result, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right,
+                                              .Bounds = New Rectangle(ClientSize.Width - (results.Length - i) * (75 + ButtonSpacing), ClientSize.Height - 23 - 2 * ButtonSpacing, 75, 23)})
+            Next
+            _allowClose = results.Contains("2"c) OrElse _buttons = MessageBoxButtons.OK
         End Sub
 
     End Class

@@ -1,16 +1,28 @@
 Imports System.IO
 Imports TextEditing
+Imports MessageDialogs
 
 Namespace hostsED
 Public Class Form1
     Friend Shared 运行中 As Boolean
     Friend 文件 As String = If(My.Application.CommandLineArgs.Count > 0, My.Application.CommandLineArgs(0), Path.Combine(Environment.SystemDirectory, "drivers\etc\hosts"))
     Private 原文 As String
+    Private 监视 As FileSystemWatcher
 
     Private Sub Form1_Load(ByVal e As Object, ByVal r As EventArgs) Handles MyBase.Load
 
         HostsTextBox1._loadProgressBar = ProgressBar1
         载入()
+        监视 = New FileSystemWatcher(Path.GetDirectoryName(Path.GetFullPath(文件)), Path.GetFileName(文件))
+        AddHandler 监视.Changed, AddressOf New WatcherTimer(AddressOf 文件已变).OnFileChanged
+        监视.EnableRaisingEvents = True
+    End Sub
+
+    Private Sub 文件已变(ByVal e As Object, ByVal r As FileSystemEventArgs)
+
+        Invoke(New MethodInvoker(Sub()
+                                     If File.ReadAllText(文件) <> 原文 AndAlso NativeDialogHelper.ShowMessage(Me, "文件已在外部更改，是否重新载入？", Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, {"重新载入", "忽略"}) = DialogResult.Yes Then 载入()
+                                 End Sub))
     End Sub
 
     Private Sub 载入()
