@@ -83,10 +83,9 @@ Class NativeDialogHelper
         Friend Shared Function GetWindow(ByVal hWnd As IntPtr, ByVal wCmd As Integer) As IntPtr
         End Function
         ''' <summary>
-        ''' Without a CharSet this binds the ANSI export, so the text passes through the system code
-        ''' page.
+        ''' Binds the wide-character export, so the text keeps every Unicode character.
         ''' </summary>
-        <DllImport("user32.dll", EntryPoint:="SetWindowText")>
+        <DllImport("user32.dll", EntryPoint:="SetWindowText", CharSet:=CharSet.Unicode)>
         Friend Shared Function SetWindowText(ByVal hWnd As IntPtr, ByVal lpString As String) As Boolean
         End Function
         ''' <summary>
