@@ -81,7 +81,7 @@ Public Class Form1
             Dim s As Integer = 起点, n As Integer = i
             起点 += 行(i).Length + 1
             If 行(i).Trim() = "" Then Continue For
-            Dim 相关 As Boolean = 行(i).Split("#"c)(0).Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Any(Function(h) 域名.Any(Function(d) h.ToLower() = d OrElse h.ToLower().EndsWith("." & d)))
+            Dim 相关 As Boolean = 行(i).ToLower().Split("#"c)(0).Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Any(Function(h) 域名.Any(Function(d) h = d OrElse h.EndsWith("." & d)))
             If 相关 AndAlso 首行 < 0 Then 首行 = i
             If Not f.Invoke(New Func(Of Boolean)(Function()
                                                      Form3.ProgressBar1.Value = n + 1
