@@ -91,19 +91,19 @@ Public Class Form1Tests
             Threading.Thread.Sleep(1)
         Loop
         Pump(5, Function() Not Form1.运行中)
-        Dim p As Point = t.GetMouseLocation(), lines As New List(Of Integer)
+        Dim p As Point = t.GetSelection(), lines As New List(Of Integer)
         For i As Integer = 0 To t.Lines.Length - 1
             t.Select(t.GetFirstCharIndexFromLine(i), 1)
             If t.Lines(i) <> "" AndAlso t.SelectionFont.Bold Then lines.Add(i)
         Next
-        t.SetMouseLocation(p)
+        t.SetSelection(p)
         Return lines.ToArray()
     End Function
 
     <Test> Public Sub MarksLinesOfRelatedDomains()
         Dim t As HostsTextBox = Open("# a.example.com" & vbLf & "1.1.1.1 other.net" & vbLf & vbLf & "2.2.2.2 x.net A.Example.com # c" & vbLf & "3.3.3.3 notexample.com" & vbLf & "4.4.4.4 x.org")
         Assert.AreEqual({3, 5}, Marked(t, "example.com" & vbLf & vbLf & " x.org"))
-        Assert.AreEqual(New Point(t.GetFirstCharIndexFromLine(3), t.Lines(3).Length), t.GetMouseLocation())
+        Assert.AreEqual(New Point(t.GetFirstCharIndexFromLine(3), t.Lines(3).Length), t.GetSelection())
         Assert.IsEmpty(Marked(t, ""))
     End Sub
 End Class

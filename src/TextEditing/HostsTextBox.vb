@@ -1,7 +1,5 @@
-Imports System.Drawing.Point
 Imports System.Runtime.InteropServices
 Imports System.Drawing
-Imports System.Drawing.Drawing2D
 Namespace TextEditing
 Friend Class HostsTextBox
     Inherits RichTextBox
@@ -45,12 +43,12 @@ Friend Class HostsTextBox
         If Not _suppressEvents AndAlso Not _isHighlighting Then UpdateUndoHistory()
         MyBase.OnTextChanged(e)
     End Sub
-    Friend Sub SetScrollPos(ByVal e As Integer)
+    Friend Sub SetScrollPos(ByVal charIndex As Integer)
 
-        Dim p As Point = GetMouseLocation()
-        Me.Select(e, 0)
+        Dim p As Point = GetSelection()
+        Me.Select(charIndex, 0)
         Me.ScrollToCaret()
-        SetMouseLocation(p)
+        SetSelection(p)
     End Sub
     Friend Function GetCaretLine() As Integer
         Return Me.GetLineFromCharIndex(Me.SelectionStart)
@@ -115,18 +113,18 @@ Friend Class HostsTextBox
         _lastText = Me.Text
         _redoStack.Clear()
     End Sub
-    Friend Sub SelectRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
+    Friend Sub SelectRange(ByVal start As Integer, ByVal length As Integer, Optional ByVal scroll As Boolean = True)
 
-        Me.Select(e, r)
-        If s Then Me.ScrollToCaret()
+        Me.Select(start, length)
+        If scroll Then Me.ScrollToCaret()
     End Sub
-    Friend Sub ScrollToLine(ByVal e As Integer, ByVal r As Integer)
-        SetScrollPos(Me.GetFirstCharIndexFromLine(e) + r)
+    Friend Sub ScrollToLine(ByVal line As Integer, ByVal offset As Integer)
+        SetScrollPos(Me.GetFirstCharIndexFromLine(line) + offset)
     End Sub
-    Friend Sub RefreshDisplay(Optional ByVal e As Boolean = True)
+    Friend Sub RefreshDisplay(Optional ByVal clear As Boolean = True)
 
         BeginUpdate()
-        If e Then ClearHighlighting()
+        If clear Then ClearHighlighting()
         ApplyHighlighting()
         EndUpdate()
     End Sub
@@ -135,18 +133,18 @@ Friend Class HostsTextBox
 
         HighlightRange(0, Me.TextLength, False)
     End Sub
-    Friend Sub HighlightRange(ByVal e As Integer, ByVal r As Integer, Optional ByVal s As Boolean = True)
+    Friend Sub HighlightRange(ByVal start As Integer, ByVal length As Integer, Optional ByVal bold As Boolean = True)
 
-        Me.Select(e, r)
-        Me.SelectionFont = New Font(Me.Font, If(s, FontStyle.Bold, FontStyle.Regular))
+        Me.Select(start, length)
+        Me.SelectionFont = New Font(Me.Font, If(bold, FontStyle.Bold, FontStyle.Regular))
     End Sub
     Friend Sub BeginUpdate()
-        _selection = GetMouseLocation()
+        _selection = GetSelection()
         _scrollPosition = Me.GetCharIndexFromPosition(New Point(0, 0))
     End Sub
 
     Friend Sub EndUpdate()
-        SetMouseLocation(_selection)
+        SetSelection(_selection)
         SetScrollPos(_scrollPosition)
     End Sub
 
@@ -155,16 +153,16 @@ Friend Class HostsTextBox
         MyBase.WndProc(e)
     End Sub
     ''' <summary>
-    ''' X carries SelectionStart and Y SelectionLength; nothing here reads the mouse.
+    ''' X carries SelectionStart and Y SelectionLength.
     ''' </summary>
-    Public Function GetMouseLocation() As Point
+    Public Function GetSelection() As Point
         Return New Point(Me.SelectionStart, Me.SelectionLength)
     End Function
     ''' <summary>
     ''' Start is set before length, so the length counts from the new start; Point(10, 4) selects
     ''' characters 10 to 13.
     ''' </summary>
-    Public Sub SetMouseLocation(ByVal value As Point)
+    Public Sub SetSelection(ByVal value As Point)
         Me.SelectionStart = value.X
         Me.SelectionLength = value.Y
     End Sub
