@@ -1,5 +1,3 @@
-Imports System.Drawing.Point
-Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices
 Imports System.Text
 
@@ -12,8 +10,8 @@ Class NativeDialogHelper
 #Region "  消息框 "
 
 
-    Public Shared Function ShowMessage(ByVal owner As Form, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, ByVal defaultButton As MessageBoxDefaultButton, ByVal Str() As String) As DialogResult
-        Dim form As New MessageBoxForm(buttons, Str)
+    Public Shared Function ShowMessage(ByVal owner As Form, ByVal message As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, ByVal defaultButton As MessageBoxDefaultButton, ByVal buttonTexts() As String) As DialogResult
+        Dim form As New MessageBoxForm(buttons, buttonTexts)
         Dim label As New Label With {.Text = message, .AutoSize = True, .Location = New Point(60, 20)}
         form.Controls.Add(label)
         If icon <> MessageBoxIcon.None Then form.Controls.Add(New PictureBox With {.Image = {SystemIcons.Hand, SystemIcons.Question, SystemIcons.Exclamation, SystemIcons.Asterisk}(icon \ 16 - 1).ToBitmap(), .Bounds = New Rectangle(15, 15, 32, 32)})
@@ -39,19 +37,19 @@ Class NativeDialogHelper
             Return _allowClose
         End Function
 
-        Friend Sub SetAllowClose(ByVal e As Boolean)
-            _allowClose = e
+        Friend Sub SetAllowClose(ByVal value As Boolean)
+            _allowClose = value
         End Sub
 
-        Friend Sub New(ByVal buttons As MessageBoxButtons, ByVal Str() As String)
+        Friend Sub New(ByVal buttons As MessageBoxButtons, ByVal buttonTexts() As String)
             ' The caller's array is stored, not copied, so later changes to it show through.
-            _buttonTexts = Str
+            _buttonTexts = buttonTexts
             _buttons = buttons
             LayoutButtons()
         End Sub
 
         Protected Overrides Sub OnShown(ByVal e As EventArgs)
-            MyBase.OnShown((e))
+            MyBase.OnShown(e)
         End Sub
         Protected Overrides Sub WndProc(ByRef e As Message)
             ' WM_CLOSE
@@ -96,11 +94,11 @@ Class NativeDialogHelper
         End Function
 
         Friend Shared Function GetWindowClassName(ByVal hWnd As IntPtr) As String
-            Dim lpString As System.Text.StringBuilder = New System.Text.StringBuilder(100)
+            Dim className As New StringBuilder(100)
             ' nMaxCount counts the terminating null, so names over 99 characters come back cut;
             ' the returned count is ignored.
-            NativeMethods.GetClassNameW(hWnd, lpString, lpString.Capacity)
-            Return lpString.ToString
+            GetClassNameW(hWnd, className, className.Capacity)
+            Return className.ToString
         End Function
     End Class
 
