@@ -57,7 +57,7 @@ Class NativeDialogHelper
                 If _allowClose Then DialogResult = If(_buttons = MessageBoxButtons.OK, DialogResult.OK, DialogResult.Cancel)
                 Return
             End If
-            MyBase.WndProc((e))
+            MyBase.WndProc(e)
         End Sub
         Private Sub LayoutButtons()
 
