@@ -7,7 +7,7 @@ Public Class Form2
         ' Either branch runs Form1.Rc off the UI thread.
         If Form1.运行中 Then
             Dim CBackgroundWorker As BackgroundWorker = New BackgroundWorker
-            AddHandler CBackgroundWorker.DoWork, Sub(RR, RU) Form1.Rc()
+            AddHandler CBackgroundWorker.DoWork, Sub(sender, args) Form1.Rc()
             CBackgroundWorker.RunWorkerAsync()
         Else
             Dim CThread As Threading.Thread = New Threading.Thread(AddressOf Form1.Rc)

@@ -1,6 +1,6 @@
 Namespace hostsED
 Public Class Form3
-    Private Sub Form2_FormClosing(ByVal e As Object, ByVal r As EventArgs) Handles Me.FormClosing
+    Private Sub Form3_FormClosing(ByVal e As Object, ByVal r As EventArgs) Handles Me.FormClosing
 
         Me.Hide()
         ' Cancelled when this form is the sender, so the progress window is only hidden and can be
