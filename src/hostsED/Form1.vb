@@ -92,7 +92,7 @@ Public Class Form1
         f.Invoke(New MethodInvoker(Sub()
                                        Form3.Hide()
                                        If 首行 >= 0 Then
-                                           t.SelectRange(t.GetFirstCharIndexFromLine(首行), 行(首行).Length)
+                                           t.SelectRange(t.GetFirstCharIndexFromLine(首行), 行(首行).Length, False)
                                            t.ScrollToLine(首行, 0)
                                        End If
                                    End Sub))
